@@ -40,11 +40,11 @@ Namespace Mono.WebKit
         Private Sub Visit(url As String, page As String)
             hist.RemoveRange(pos + 1, hist.Count - pos - 1)
             hist.Add({New Uri(url).ToString(), page})
-            OpenEntry(hist.Count - 1)
+            OpenEntry(hist.Count - 1, True)
         End Sub
 
         ' Loads the entry off the UI thread; the events follow on the UI thread, after Go returned.
-        Private Sub OpenEntry(i As Integer)
+        Private Sub OpenEntry(i As Integer, events As Boolean)
             pos = i
             loadId += 1
             Dim id As Integer = loadId
@@ -53,7 +53,11 @@ Namespace Mono.WebKit
             Threading.ThreadPool.QueueUserWorkItem(
                 Sub()
                     If h Is Nothing Then h = Fetch(u)
-                    host.BeginInvoke(New MethodInvoker(Sub() If id = loadId Then Show(u, h)))
+                    Try
+                        host.BeginInvoke(New MethodInvoker(Sub() If id = loadId Then Show(u, h, events)))
+                    Catch ex As InvalidOperationException
+                        ' The WebBrowser's window is gone: there is nothing left to show the page in.
+                    End Try
                 End Sub)
         End Sub
 
@@ -73,10 +77,11 @@ Namespace Mono.WebKit
             End Try
         End Function
 
-        Private Sub Show(u As String, h As String)
+        Private Sub Show(u As String, h As String, events As Boolean)
             Url = u
             html = h
             view.Text = InnerText
+            If Not events Then Return
             RaiseEvent LoadStarted(Me, New LoadStartedEventArgs(u, ""))
             RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(u))
             RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs(u))
@@ -85,12 +90,12 @@ Namespace Mono.WebKit
         End Sub
 
         Public Function Back() As Boolean
-            If CanGoBack Then OpenEntry(pos - 1)
+            If CanGoBack Then OpenEntry(pos - 1, True)
             Return CanGoBack
         End Function
 
         Public Function Forward() As Boolean
-            If CanGoForward Then OpenEntry(pos + 1)
+            If CanGoForward Then OpenEntry(pos + 1, True)
             Return CanGoForward
         End Function
 
@@ -106,8 +111,12 @@ Namespace Mono.WebKit
             End Get
         End Property
 
+        ' Mono's WebBrowser calls this on Refresh, and also each time it is enabled or disabled, as
+        ' a modal dialog does. As on Windows, a refresh raises no load events; the page stays
+        ' readable meanwhile, though Mono's Refresh drops its document until a load finishes.
         Public Sub Reload([option] As ReloadOption)
-            If pos >= 0 Then OpenEntry(pos)
+            GetType(WebBrowserBase).GetField("documentReady", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(host, True)
+            If pos >= 0 Then OpenEntry(pos, False)
         End Sub
 
         ' The browser, its navigation, its window and the document are all this engine.
