@@ -6,12 +6,13 @@ Public Class Form1Tests
     Private Shared ReadOnly dir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "ebrowser-tests-" & Guid.NewGuid().ToString("N"))).FullName
     Private Shared ReadOnly web As String = Serve()
     Private Const Strip As String = "http://ads.sample-portal.example/"
+    Private Const Head As String = "<?xml version=""1.0""?>" & vbCrLf & "<Root>"
     Private ReadOnly f As Form1
     Private ReadOnly home As String = Page("home.html", "Home", "home")
 
     Public Sub New()
         Environment.CurrentDirectory = dir
-        IO.File.WriteAllText("bookmark.xml", "<Root>" & vbCrLf & "<news>" & vbCrLf & Mark("A", web & "a.html") & "</news>" & vbCrLf & Mark("B", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf)
+        IO.File.WriteAllText("bookmark.xml", Head & vbCrLf & "<news>" & vbCrLf & Mark("A", web & "a.html") & "</news>" & vbCrLf & Mark("B", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf)
         Settings.HP = home
         Settings.w1 = 760
         Settings.h1 = 650
@@ -253,6 +254,9 @@ Public Class Form1Tests
         Assert.EndsWith(Mark("C", web & "c.html") & Mark("Page", web & "p.html") & "</Root>" & vbCrLf, Bookmarks())
         f.Button4.PerformClick()
         Assert.EndsWith(Mark("Page", web & "p.html") & Mark("Page (2)", web & "p.html") & "</Root>" & vbCrLf, Bookmarks())
+        f.TreeView1.SelectedNode = Node("news")
+        f.Button4.PerformClick()
+        Assert.Contains(Mark("A", web & "a.html") & Mark("Page (3)", web & "p.html") & "</news>", Bookmarks())
     End Sub
 
     <Fact>
@@ -260,13 +264,18 @@ Public Class Form1Tests
         f.ToolStripButton6.PerformClick()
         Name("docs")
         f.Button6.PerformClick()
-        Assert.StartsWith("<Root>" & vbCrLf & "<docs>" & vbCrLf & "</docs>" & vbCrLf & "<news>", Bookmarks())
+        Assert.StartsWith(Head & vbCrLf & "<docs>" & vbCrLf & "</docs>" & vbCrLf & "<news>", Bookmarks())
         Assert.Equal("docs", f.TreeView1.SelectedNode.Text)
 
         f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
         Name("docs")
         f.Button6.PerformClick()
-        Assert.StartsWith("<Root>" & vbCrLf & "<docs_2>" & vbCrLf & "</docs_2>" & vbCrLf & "<docs>", Bookmarks())
+        Assert.StartsWith(Head & vbCrLf & "<docs_2>" & vbCrLf & "</docs_2>" & vbCrLf & "<docs>", Bookmarks())
+
+        f.TreeView1.SelectedNode = Node("C")
+        Name("later")
+        f.Button6.PerformClick()
+        Assert.Contains("</news>" & vbCrLf & "<later>" & vbCrLf & "</later>" & vbCrLf & Mark("B", web & "b.html") & Mark("C", web & "c.html"), Bookmarks())
 
         Dim before As String = Bookmarks()
         Answer(Sub(d) DirectCast(d, Form3).Button2.PerformClick())
@@ -284,20 +293,20 @@ Public Class Form1Tests
         Name("D")
         f.Button4.PerformClick()
         Dim news As String = "<news>" & vbCrLf & Mark("A", web & "a.html") & "</news>" & vbCrLf
-        Assert.Equal("<Root>" & vbCrLf & news & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
+        Assert.Equal(Head & vbCrLf & news & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
 
         f.TreeView1.SelectedNode = Node("C")
         f.Button7.PerformClick()
-        Assert.Equal("<Root>" & vbCrLf & news & Mark("C", web & "c.html") & Mark("D", web & "b.html") & "</Root>" & vbCrLf, Bookmarks())
+        Assert.Equal(Head & vbCrLf & news & Mark("C", web & "c.html") & Mark("D", web & "b.html") & "</Root>" & vbCrLf, Bookmarks())
         f.Button8.PerformClick()
-        Assert.Equal("<Root>" & vbCrLf & news & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
+        Assert.Equal(Head & vbCrLf & news & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
 
         f.TreeView1.SelectedNode = Node("news")
         f.Button6.PerformClick()
-        Assert.Equal("<Root>" & vbCrLf & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
+        Assert.Equal(Head & vbCrLf & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
         f.TreeView1.SelectedNode = Node("D")
         f.Button6.PerformClick()
-        Assert.Equal("<Root>" & vbCrLf & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
+        Assert.Equal(Head & vbCrLf & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
     End Sub
 
     <Fact>
