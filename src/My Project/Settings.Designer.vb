@@ -31,6 +31,15 @@ Namespace My
 #End If
 #End Region
 
+        ' Mono's settings provider writes every setting, an unchanged default as an empty value;
+        ' setting each value again has it written as it is.
+        Public Overrides Sub Save()
+            For Each v As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
+                v.PropertyValue = v.PropertyValue
+            Next
+            MyBase.Save()
+        End Sub
+
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
 
