@@ -30,6 +30,9 @@ Namespace Mono.WebKit
             ' view keeps the focus for selecting and copying.
             AddHandler view.GotFocus, Sub() host.GetType().GetMethod("OnGotFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(host, {EventArgs.Empty})
             host.Controls.Add(view)
+            ' An undisposed WebBrowser's finalizer would call Shutdown through the proxy, which Mono
+            ' can't invoke on its finalizer thread at exit; Shutdown has nothing to free anyway.
+            GC.SuppressFinalize(host)
             Return True
         End Function
 
