@@ -138,7 +138,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Job2_EnterOpensAnAddressOrShowsTextAsPage()
-        Dim url As String = New Uri(Page("p1.html", "Page One", "one")).ToString().Replace(New Uri(dir & "/").ToString(), web)
+        Page("p1.html", "Page One", "one")
+        Dim url As String = web & "p1.html"
         f.TextBox1.Text = url
         Fire(f.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         WaitFor(Function() f.TextBox1.Text = url AndAlso f.WebBrowser1.DocumentTitle = "Page One")
