@@ -243,7 +243,7 @@ Public Class Form1
                     Form2.Top = Control.MousePosition.Y + 20
                     Form2.Left = Control.MousePosition.X + 20
                     Form2.TopMost = True
-                    Form2.WebBrowser1.Navigate(New System.Uri("http://eow.alc.co.jp/" & selectedText & "/UTF-8/"))
+                    Form2.WebBrowser1.Navigate(New System.Uri("http://eow.alc.co.jp/" & System.Uri.EscapeDataString(selectedText) & "/UTF-8/"))
                     selectedText2 = selectedText
                 End If
                 sts = 0
