@@ -333,7 +333,12 @@ Public Class Form1
         WebBrowser1.Width = Me.Width - 16 - 120
 
         Button10.Left = Me.Width - 38
-        WebBrowser2.Left = Me.Width - 135
+        ' While widened (ad_sts = 1) the strip keeps covering the page view.
+        If ad_sts = 1 Then
+            WebBrowser2.Width = Me.Width
+        Else
+            WebBrowser2.Left = Me.Width - 135
+        End If
         WebBrowser2.Height = Me.Height - 62
 
     End Sub
