@@ -502,81 +502,84 @@ Public Class Form1
 
         TreeView1.Nodes.Clear()
 
-        While xmlr.Read = True
+        Try
+            While xmlr.Read = True
 
-            ' Text and whitespace nodes have an empty LocalName and are skipped, so only elements
-            ' and end tags drive the flags below.
-            If xmlr.LocalName <> "" Then
+                ' Text and whitespace nodes have an empty LocalName and are skipped, so only elements
+                ' and end tags drive the flags below.
+                If xmlr.LocalName <> "" Then
 
-                If xmlr.NodeType = System.Xml.XmlNodeType.Element And xmlr.LocalName = "Root" Then
+                    If xmlr.NodeType = System.Xml.XmlNodeType.Element And xmlr.LocalName = "Root" Then
 
-                    tg_tn = New TreeNode
-                    tg_tn.Text = "Root"
-                    top_tn.Nodes.Add(tg_tn)
-                    base_f = 1
-                    aft_f = 1
-                    cnt = 1
-
-                Else
-
-                    ' base_f = 1 means the reader is directly under Root. A "bookmark" there is a
-                    ' top-level bookmark (mk_f = 1). Any other name except "url" opens a folder
-                    ' (mk_f = 0).
-                    If xmlr.NodeType = System.Xml.XmlNodeType.Element And base_f = 1 And aft_f = 1 Then
-
-                        base_f = 0
-                        aft_f = 1
-                        If xmlr.LocalName = "bookmark" Then
-
-                            mk_f = 1
-
-                        ElseIf xmlr.LocalName <> "url" Then
-                            dir_tn = New TreeNode
-                            dir_tn.Nodes.Clear()
-                            dir_tn.Text = xmlr.LocalName
-                            dir = xmlr.LocalName
-                            tg_tn.Nodes.Add(dir_tn)
-                            mk_f = 0
-                            cnt = cnt + 1
-                        Else
-                            base_f = 1
-
-                        End If
-
-                    ElseIf aft_f = 1 And xmlr.LocalName = dir Then
+                        tg_tn = New TreeNode
+                        tg_tn.Text = "Root"
+                        top_tn.Nodes.Add(tg_tn)
                         base_f = 1
                         aft_f = 1
+                        cnt = 1
 
                     Else
 
-                        If xmlr.NodeType = System.Xml.XmlNodeType.Element And xmlr.LocalName = "title" Then
+                        ' base_f = 1 means the reader is directly under Root. A "bookmark" there is a
+                        ' top-level bookmark (mk_f = 1). Any other name except "url" opens a folder
+                        ' (mk_f = 0).
+                        If xmlr.NodeType = System.Xml.XmlNodeType.Element And base_f = 1 And aft_f = 1 Then
 
-                            ' mk_f = 0 puts the title under the current folder; mk_f = 1 makes it
-                            ' a node directly under Root.
-                            If mk_f = 0 Then
-                                file_tn = New TreeNode
-                                file_tn.Text = xmlr.ReadString
-                                dir_tn.Nodes.Add(file_tn)
-                                cnt = cnt + 1
-                            Else
+                            base_f = 0
+                            aft_f = 1
+                            If xmlr.LocalName = "bookmark" Then
+
+                                mk_f = 1
+
+                            ElseIf xmlr.LocalName <> "url" Then
                                 dir_tn = New TreeNode
                                 dir_tn.Nodes.Clear()
-                                dir_tn.Text = xmlr.ReadString
+                                dir_tn.Text = xmlr.LocalName
+                                dir = xmlr.LocalName
                                 tg_tn.Nodes.Add(dir_tn)
-                                base_f = 1
-                                aft_f = 1
+                                mk_f = 0
                                 cnt = cnt + 1
+                            Else
+                                base_f = 1
+
+                            End If
+
+                        ElseIf aft_f = 1 And xmlr.LocalName = dir Then
+                            base_f = 1
+                            aft_f = 1
+
+                        Else
+
+                            If xmlr.NodeType = System.Xml.XmlNodeType.Element And xmlr.LocalName = "title" Then
+
+                                ' mk_f = 0 puts the title under the current folder; mk_f = 1 makes it
+                                ' a node directly under Root.
+                                If mk_f = 0 Then
+                                    file_tn = New TreeNode
+                                    file_tn.Text = xmlr.ReadString
+                                    dir_tn.Nodes.Add(file_tn)
+                                    cnt = cnt + 1
+                                Else
+                                    dir_tn = New TreeNode
+                                    dir_tn.Nodes.Clear()
+                                    dir_tn.Text = xmlr.ReadString
+                                    tg_tn.Nodes.Add(dir_tn)
+                                    base_f = 1
+                                    aft_f = 1
+                                    cnt = cnt + 1
+                                End If
+
                             End If
 
                         End If
 
                     End If
-
                 End If
-            End If
-        End While
+            End While
 
-        xmlr.Close()
+        Finally
+            xmlr.Close()
+        End Try
         TreeView1.Nodes.Add(tg_tn)
         ' One 15-pixel row per node plus 34. For example, Root, one folder and two bookmarks give
         ' cnt = 4 and a height of 5 * 15 + 34 = 109. The buttons then sit 42 pixels above the
