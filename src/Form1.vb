@@ -717,7 +717,7 @@ Public Class Form1
                 Dim p3 As Integer
                 Dim strc As Integer
 
-                tt = TreeView1.SelectedNode.Text
+                tt = xml_text(TreeView1.SelectedNode.Text)
                 tt2 = WebBrowser1.DocumentTitle
 
                 strc = 2
@@ -725,22 +725,22 @@ Public Class Form1
                     ' The check is a substring search over the whole file, so a title found
                     ' anywhere, even inside a URL, gets numbered. "News" becomes "News (2)", then
                     ' "News (3)", until no match remains.
-                    If xmlr.IndexOf(tt2) <> -1 Then
+                    If xmlr.IndexOf(xml_text(tt2)) <> -1 Then
                         tt2 = WebBrowser1.DocumentTitle & " (" & strc & ")"
                         strc = strc + 1
                     End If
 
-                Loop Until xmlr.IndexOf(tt2) = -1
+                Loop Until xmlr.IndexOf(xml_text(tt2)) = -1
 
-                strw = vbNewLine & "<bookmark>" & vbNewLine & "<title>" & tt2
-                strw = strw + "</title>" & vbNewLine & "<url>" & WebBrowser1.Url.ToString
+                strw = vbNewLine & "<bookmark>" & vbNewLine & "<title>" & xml_text(tt2)
+                strw = strw + "</title>" & vbNewLine & "<url>" & xml_text(WebBrowser1.Url.ToString)
                 strw = strw + "</url>" & vbNewLine & "</bookmark>" & vbNewLine
 
                 sel_tt = tt2
 
-                ' Tree nodes are found by the first occurrence of their text in the file. Titles
-                ' and folder names are kept unique so that this lands on the right item.
-                d1 = xmlr.IndexOf(tt) + tt.Length
+                ' Tree nodes are found by their text between title tags, else by their folder tag.
+                ' Titles and folder names are kept unique so that this lands on the right item.
+                d1 = node_at(xmlr, tt) + tt.Length
 
                 ' d1 points just past the text. "</title>" there means the selection is a
                 ' bookmark, and 11 is the length of "</bookmark>", so the new bookmark goes right
@@ -821,8 +821,8 @@ Public Class Form1
                 Dim p4 As Integer
                 Dim f As Integer = 0
 
-                tt = TreeView1.SelectedNode.Text
-                p4 = sl.IndexOf(TreeView1.SelectedNode.Text)
+                tt = xml_text(TreeView1.SelectedNode.Text)
+                p4 = node_at(sl, tt)
 
                 f = 0
                 ' "<title>" (7 characters) just before the match marks a bookmark title. The loop
@@ -850,7 +850,7 @@ Public Class Form1
                 End If
 
                 TextBox2.Text = "Rename"
-                TextBox3.Text = tt
+                TextBox3.Text = TreeView1.SelectedNode.Text
                 st = 2
                 Dim frm3 As New Form3
                 frm3.ShowDialog(Me)
@@ -860,6 +860,7 @@ Public Class Form1
                 ' TextBox2 leaves the file unchanged.
                 If TextBox2.Text <> "" Then
 
+                    If p1 = 1 Then TextBox2.Text = System.Xml.XmlConvert.EncodeLocalName(TextBox2.Text)
                     tt2 = TextBox2.Text
 
                     Do
@@ -875,9 +876,9 @@ Public Class Form1
 
                     If p1 = 0 Then
 
-                        ' A title rename replaces every occurrence of the old text anywhere in the
-                        ' file. A folder rename touches only its opening and closing tags.
-                        sl = sl.Replace(tt, tt2)
+                        ' A title rename replaces the old title between its tags. A folder rename
+                        ' touches only its opening and closing tags.
+                        sl = sl.Replace("<title>" & tt & "</title>", "<title>" & xml_text(tt2) & "</title>")
 
                     Else
 
@@ -961,15 +962,15 @@ Public Class Form1
                 Dim tg As String
                 Dim ff As Integer
 
-                tt = TreeView1.SelectedNode.Text
-                p1 = sl.IndexOf(TreeView1.SelectedNode.Text)
+                tt = xml_text(TreeView1.SelectedNode.Text)
+                p1 = node_at(sl, tt)
 
 
                 If sl.Substring(p1 + tt.Length, 8) = "</title>" Then
 
                     ' p1 ends inside the url text, so searching back for "<bookmark>" from each
-                    ' hit finds the block that holds it. The loop repeats until that url no longer
-                    ' occurs.
+                    ' hit finds the block that holds it. The loop repeats until no url element holds
+                    ' that url.
                     p1 = sl.IndexOf("<url>", p1) + 5
                     p2 = sl.IndexOf("</url>", p1)
                     tt = sl.Substring(p1, p2 - p1)
@@ -984,7 +985,7 @@ Public Class Form1
 
                         sl = sl.Remove(p1, p2 - p1)
                         sl = sl.Replace(vbNewLine & vbNewLine, vbNewLine)
-                        p1 = sl.IndexOf(tt)
+                        p1 = sl.IndexOf("<url>" & tt & "</url>")
 
                         If p1 = -1 Then
                             ff = 1
@@ -1041,7 +1042,7 @@ Public Class Form1
                     p1 = sl.IndexOf("<Root>") + 6
 
                 Else
-                    p1 = sl.IndexOf(TreeView1.SelectedNode.Text)
+                    p1 = node_at(sl, xml_text(TreeView1.SelectedNode.Text))
 
                     If sl.Substring(p1 - 7, 7) = "<title>" Then
 
@@ -1076,6 +1077,8 @@ Public Class Form1
                 frm3.Dispose()
 
                 If TextBox2.Text <> "" Then
+                    ' Folder names are element names, so one that is no XML name is encoded.
+                    TextBox2.Text = System.Xml.XmlConvert.EncodeLocalName(TextBox2.Text)
                     tt = TextBox2.Text
 
                     Do
@@ -1134,6 +1137,17 @@ Public Class Form1
         Next
         Return (list)
     End Function
+
+    ' Writes a title or url as XML text.
+    Private Function xml_text(ByVal s As String) As String
+        Return s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+    End Function
+
+    ' Finds a node's text in the file: between title tags, else in its folder's opening tag.
+    Private Function node_at(ByVal sl As String, ByVal tt As String) As Integer
+        node_at = sl.IndexOf("<title>" & tt & "</title>") + 7
+        If node_at = 6 Then node_at = sl.IndexOf("<" & tt & ">") + 1
+    End Function
 #End Region
 
 #Region "bookmark Button7"
@@ -1162,8 +1176,8 @@ Public Class Form1
         sr.Dispose()
         sr.Close()
 
-        p1 = sl.IndexOf(TreeView1.SelectedNode.Text)
-        tt = TreeView1.SelectedNode.Text
+        tt = xml_text(TreeView1.SelectedNode.Text)
+        p1 = node_at(sl, tt)
 
         ff = 0
 
@@ -1204,7 +1218,7 @@ Public Class Form1
             Loop Until ff = 1
 
         Else
-            ' IndexOf found the name just after "<", so stepping back one puts p1 on the opening
+            ' node_at found the name just after "<", so stepping back one puts p1 on the opening
             ' tag. p3 ends after "</name>", which is the name length plus 3.
             p1 = p1 - 1
             p3 = sl.IndexOf("</" & tt & ">", p1) + tt.Length + 3
@@ -1249,7 +1263,7 @@ Public Class Form1
 
         For Each nd As TreeNode In GetAllNodes(TreeView1.Nodes)
 
-            If nd.Text = tt Then
+            If xml_text(nd.Text) = tt Then
 
                 TreeView1.SelectedNode = nd
                 TreeView1.Focus()
@@ -1286,8 +1300,8 @@ Public Class Form1
         sr.Dispose()
         sr.Close()
 
-        p1 = sl.IndexOf(TreeView1.SelectedNode.Text)
-        tt = TreeView1.SelectedNode.Text
+        tt = xml_text(TreeView1.SelectedNode.Text)
+        p1 = node_at(sl, tt)
 
         ff = 0
 
@@ -1300,7 +1314,10 @@ Public Class Form1
                     p1 = sl.LastIndexOf("<bookmark>", p1)
 
                     ' Skipping the 2-character CRLF after "</bookmark>" shows whether the next
-                    ' item is another bookmark.
+                    ' item is another bookmark, or the end of Root, where nothing moves.
+                    If sl.Substring(p3 + 2, 7) = "</Root>" Then
+                        Exit Sub
+                    End If
                     If sl.Substring(p3 + 2, 10) = "<bookmark>" Then
                         p4 = sl.IndexOf("<bookmark>", p1 + 1)
                         p2 = sl.IndexOf("</bookmark>", p4) + 11
@@ -1329,7 +1346,8 @@ Public Class Form1
 
             p4 = sl.IndexOf("<", p3 + 1)
 
-            If p4 > 0 Then
+            ' A closing tag next means the folder is last under Root, and nothing moves.
+            If p4 > 0 AndAlso sl.Substring(p4, 2) <> "</" Then
 
                 p2 = sl.IndexOf(">", p4)
                 Dim tt2 As String = sl.Substring(p4 + 1, p2 - 1 - p4)
@@ -1360,7 +1378,7 @@ Public Class Form1
 
         For Each nd As TreeNode In GetAllNodes(TreeView1.Nodes)
 
-            If nd.Text = tt Then
+            If xml_text(nd.Text) = tt Then
 
                 TreeView1.SelectedNode = nd
                 TreeView1.Focus()

@@ -258,6 +258,15 @@ Public Class Form1Tests
         f.TreeView1.SelectedNode = Node("news")
         f.Button4.PerformClick()
         Assert.Contains(Mark("A", web & "a.html") & Mark("Page (3)", web & "p.html") & "</news>", Bookmarks())
+
+        ' A title and an address with "&" are written as XML text, so the tree still loads.
+        Page("q.html", "Q & A", "q")
+        Open(web & "q.html?x=1&y=2")
+        f.TreeView1.SelectedNode = Node("C")
+        f.Button4.PerformClick()
+        f.TreeView1.SelectedNode = Node("Q & A")
+        f.Button4.PerformClick()
+        Assert.Contains(Mark("C", web & "c.html") & Mark("Q &amp; A", web & "q.html?x=1&amp;y=2") & Mark("Q &amp; A (2)", web & "q.html?x=1&amp;y=2"), Bookmarks())
     End Sub
 
     <Fact>
@@ -277,6 +286,12 @@ Public Class Form1Tests
         Name("later")
         f.Button6.PerformClick()
         Assert.Contains("</news>" & vbCrLf & "<later>" & vbCrLf & "</later>" & vbCrLf & Mark("B", web & "b.html") & Mark("C", web & "c.html"), Bookmarks())
+
+        ' A name that is no XML name is encoded, so the file stays valid.
+        f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
+        Name("my docs")
+        f.Button6.PerformClick()
+        Assert.Equal("my_x0020_docs", f.TreeView1.SelectedNode.Text)
 
         Dim before As String = Bookmarks()
         Answer(Sub(d) DirectCast(d, Form3).Button2.PerformClick())
@@ -302,12 +317,35 @@ Public Class Form1Tests
         f.Button8.PerformClick()
         Assert.Equal(Head & vbCrLf & news & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
 
+        ' Down stops at the end of Root.
+        f.TreeView1.SelectedNode = Node("C")
+        f.Button8.PerformClick()
+        f.TreeView1.SelectedNode = Node("news")
+        For i As Integer = 1 To 3
+            f.Button8.PerformClick()
+        Next
+        Assert.Equal(Head & vbCrLf & Mark("D", web & "b.html") & Mark("C", web & "c.html") & news & "</Root>" & vbCrLf, Bookmarks())
+
         f.TreeView1.SelectedNode = Node("news")
         f.Button6.PerformClick()
         Assert.Equal(Head & vbCrLf & Mark("D", web & "b.html") & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
         f.TreeView1.SelectedNode = Node("D")
         f.Button6.PerformClick()
         Assert.Equal(Head & vbCrLf & Mark("C", web & "c.html") & "</Root>" & vbCrLf, Bookmarks())
+
+        ' Edits touch only the picked item, though its text stands in other items too.
+        IO.File.WriteAllText("bookmark.xml", Head & vbCrLf & Mark("home", web) & Mark("page", web & "docs/page.html") & "<docs>" & vbCrLf & "</docs>" & vbCrLf & "</Root>" & vbCrLf)
+        f.ToolStripButton5.PerformClick()
+        f.ToolStripButton5.PerformClick()
+        f.Button4.PerformClick()
+        f.TreeView1.SelectedNode = Node("page")
+        Name("P")
+        f.Button4.PerformClick()
+        f.TreeView1.SelectedNode = Node("docs")
+        f.Button6.PerformClick()
+        f.TreeView1.SelectedNode = Node("home")
+        f.Button6.PerformClick()
+        Assert.Equal(Head & vbCrLf & Mark("P", web & "docs/page.html") & "</Root>" & vbCrLf, Bookmarks())
     End Sub
 
     <Fact>
