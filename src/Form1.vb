@@ -1145,8 +1145,9 @@ Public Class Form1
 
     ' Finds a node's text in the file: between title tags, else in its folder's opening tag.
     Private Function node_at(ByVal sl As String, ByVal tt As String) As Integer
-        node_at = sl.IndexOf("<title>" & tt & "</title>") + 7
-        If node_at = 6 Then node_at = sl.IndexOf("<" & tt & ">") + 1
+        Dim p As Integer = sl.IndexOf("<title>" & tt & "</title>")
+        If p <> -1 Then Return p + 7
+        Return sl.IndexOf("<" & tt & ">") + 1
     End Function
 #End Region
 
