@@ -130,14 +130,14 @@ Public Class Form1Tests
     End Function
 
     <Fact>
-    Public Sub Job1_StartOpensSavedBoundsAndLoadsHomeAndStrip()
+    Public Sub StartOpensSavedBoundsAndLoadsHomeAndStrip()
         Assert.Equal(New Rectangle(15, 10, 760, 650), f.Bounds)
         Assert.Equal("Home", f.WebBrowser1.DocumentTitle)
         WaitFor(Function() f.WebBrowser2.Url IsNot Nothing AndAlso f.WebBrowser2.Url.ToString() = Strip)
     End Sub
 
     <Fact>
-    Public Sub Job2_EnterOpensAnAddressOrShowsTextAsPage()
+    Public Sub EnterOpensAnAddressOrShowsTextAsPage()
         Page("p1.html", "Page One", "one")
         Dim url As String = web & "p1.html"
         f.TextBox1.Text = url
@@ -151,7 +151,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job3_DropOpensFilesShortcutsAddressesAndShowsText()
+    Public Sub DropOpensFilesShortcutsAddressesAndShowsText()
         Dim target As String = Page("target.html", "Target", "target")
         Dim url As String = IO.Path.Combine(dir, "t.url")
         IO.File.WriteAllText(url, "[InternetShortcut]" & vbCrLf & "URL=" & target & vbCrLf)
@@ -190,7 +190,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job4_BackForwardRefreshHomeFollowHistory()
+    Public Sub BackForwardRefreshHomeFollowHistory()
         Dim one As String = Page("one.html", "One", "one")
         Dim two As String = Page("two.html", "Two", "two")
         Assert.False(f.ToolStripButton1.Enabled)
@@ -211,7 +211,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job5_PasteShowsClipboardAsPageAndEmptiesIt()
+    Public Sub PasteShowsClipboardAsPageAndEmptiesIt()
         Clipboard.SetText("pasted" & vbCrLf & "text")
         f.ToolStripButton7.PerformClick()
         WaitFor(Function() f.TextBox1.Text = "about:blank")
@@ -220,7 +220,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job6_SetHomeKeepsTheCurrentAddress()
+    Public Sub SetHomeKeepsTheCurrentAddress()
         Dim one As String = Page("one.html", "One", "one")
         Open(one)
         f.ToolStripMenuItem1.PerformClick()
@@ -228,7 +228,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job8_TreeShowsRootFoldersAndTitlesAndOpensAPick()
+    Public Sub TreeShowsRootFoldersAndTitlesAndOpensAPick()
         f.ToolStripButton5.PerformClick()
         Assert.True(f.TreeView1.Visible)
         Dim root As TreeNode = f.TreeView1.Nodes(0)
@@ -247,7 +247,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job9_AddBookmarkAddsThePageAndNumbersATakenTitle()
+    Public Sub AddBookmarkAddsThePageAndNumbersATakenTitle()
         Page("p.html", "Page", "p")
         Open(web & "p.html")
         f.ToolStripButton6.PerformClick()
@@ -270,7 +270,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job10_MakeDirectoryAddsAFolderAndNumbersATakenName()
+    Public Sub MakeDirectoryAddsAFolderAndNumbersATakenName()
         f.ToolStripButton6.PerformClick()
         Name("docs")
         f.Button6.PerformClick()
@@ -300,7 +300,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job11_RenameDeleteUpDownEditTheFile()
+    Public Sub RenameDeleteUpDownEditTheFile()
         f.ToolStripButton5.PerformClick()
         f.Button4.PerformClick()
         Assert.Equal("Rename", f.Button4.Text)
@@ -349,7 +349,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job12_PdfPageTellsToCopyByHandThenACopyOpensTheLookup()
+    Public Sub PdfPageTellsToCopyByHandThenACopyOpensTheLookup()
         Dim told As Boolean = False
         Answer(Sub(d)
                    told = True
@@ -363,7 +363,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job13_TranslateSendsThePageTextWhenTheClipboardIsEmpty()
+    Public Sub TranslateSendsThePageTextWhenTheClipboardIsEmpty()
         Open(Page("words.html", "Words", "good morning"))
         Clipboard.SetDataObject(New DataObject())
         f.Button2.PerformClick()
@@ -373,7 +373,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job15_OtherPageWidensTheStripAndCloseNarrowsIt()
+    Public Sub OtherPageWidensTheStripAndCloseNarrowsIt()
         WaitFor(Function() f.WebBrowser2.Url IsNot Nothing)
         f.WebBrowser2.Navigate(New Uri(Page("ad.html", "Ad", "ad")))
         WaitFor(Function() f.Button10.Visible)
@@ -385,7 +385,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job17_ClosingSavesSizeAndPosition()
+    Public Sub ClosingSavesSizeAndPosition()
         f.SetBounds(20, 30, 700, 600)
         f.Close()
         Assert.Equal({20, 30, 700, 600, Form2.Width, Form2.Height}, {Settings.pl1, Settings.pt1, Settings.w1, Settings.h1, Settings.w2, Settings.h2})
