@@ -700,12 +700,12 @@ Public Class Form1
                     Exit Sub
                 End If
 
-                Dim xmlr As String
+                Dim sl As String
                 ' The file is read and written with the system ANSI code page (Encoding.Default),
                 ' and every write below keeps that encoding.
                 Dim sr As New System.IO.StreamReader("bookmark.xml", System.Text.Encoding.Default)
 
-                xmlr = sr.ReadToEnd
+                sl = sr.ReadToEnd
                 sr.Dispose()
                 sr.Close()
 
@@ -725,12 +725,12 @@ Public Class Form1
                     ' The check is a substring search over the whole file, so a title found
                     ' anywhere, even inside a URL, gets numbered. "News" becomes "News (2)", then
                     ' "News (3)", until no match remains.
-                    If xmlr.IndexOf(xml_text(tt2)) <> -1 Then
+                    If sl.IndexOf(xml_text(tt2)) <> -1 Then
                         tt2 = WebBrowser1.DocumentTitle & " (" & strc & ")"
                         strc = strc + 1
                     End If
 
-                Loop Until xmlr.IndexOf(xml_text(tt2)) = -1
+                Loop Until sl.IndexOf(xml_text(tt2)) = -1
 
                 strw = vbNewLine & "<bookmark>" & vbNewLine & "<title>" & xml_text(tt2)
                 strw = strw + "</title>" & vbNewLine & "<url>" & xml_text(WebBrowser1.Url.ToString)
@@ -740,36 +740,36 @@ Public Class Form1
 
                 ' Tree nodes are found by their text between title tags, else by their folder tag.
                 ' Titles and folder names are kept unique so that this lands on the right item.
-                d1 = node_at(xmlr, tt) + tt.Length
+                d1 = node_at(sl, tt) + tt.Length
 
                 ' d1 points just past the text. "</title>" there means the selection is a
                 ' bookmark, and 11 is the length of "</bookmark>", so the new bookmark goes right
                 ' after it.
-                If xmlr.Substring(d1, 8) = "</title>" Then
+                If sl.Substring(d1, 8) = "</title>" Then
 
-                    p3 = xmlr.IndexOf("</bookmark>", d1) + 11
+                    p3 = sl.IndexOf("</bookmark>", d1) + 11
 
                 ElseIf TreeView1.SelectedNode.Text = "Root" Then
 
                     ' On Root the bookmark is added as the last child; on a folder, just before
                     ' the folder's closing tag.
-                    p3 = xmlr.IndexOf("</Root>", d1)
+                    p3 = sl.IndexOf("</Root>", d1)
                     strw = strw + vbNewLine
 
                 Else
 
-                    p3 = xmlr.IndexOf("</" & tt & ">", d1)
+                    p3 = sl.IndexOf("</" & tt & ">", d1)
 
                 End If
 
-                xmlr = xmlr.Insert(p3, strw)
+                sl = sl.Insert(p3, strw)
                 ' The leading and trailing CRLF of the inserted block can double up with existing
                 ' ones; this folds them back to one.
-                xmlr = xmlr.Replace(vbNewLine & vbNewLine, vbNewLine)
+                sl = sl.Replace(vbNewLine & vbNewLine, vbNewLine)
 
 
                 Dim sw As New System.IO.StreamWriter("bookmark.xml", False, System.Text.Encoding.Default)
-                sw.Write(xmlr)
+                sw.Write(sl)
                 sw.Dispose()
                 sw.Close()
 
@@ -1420,7 +1420,7 @@ Public Class Form1
     End Sub
 #End Region
 
-#Region "ContextMenu ToolStripMenuItem1 Click  Set Bookmark"
+#Region "ContextMenu ToolStripMenuItem1 Click  Set Home"
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
         My.Settings.HP = WebBrowser1.Url.ToString
     End Sub
