@@ -55,7 +55,7 @@ Public Class Form1
         str_main = e.Data.GetData(GetType(String))
         str = e.Data.GetData(GetType(String))
 
-        Dim F As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        Dim F As String() = e.Data.GetData(DataFormats.FileDrop)
 
         'ファイルの場合
 
@@ -107,8 +107,7 @@ Public Class Form1
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Size and position are saved only in the Normal state. A minimized or maximized window
         ' leaves the last normal bounds for the next load.
-        Dim ws As FormWindowState = Me.WindowState
-        Select Case ws
+        Select Case Me.WindowState
             Case FormWindowState.Normal
                 My.Settings.w1 = Me.Width
                 My.Settings.h1 = Me.Height
@@ -157,10 +156,9 @@ Public Class Form1
         WebBrowser2.Navigate(New System.Uri(TextBox4.Text))
 
         'IE11対応
-        Dim osv As OperatingSystem = Environment.OSVersion
         ' Only the first three characters are compared, e.g. "6.1.7601.65536" gives "6.1". A
         ' two-digit major version gives "10.", which matches no case, so no value is written.
-        Dim os As String = osv.Version.ToString.Substring(0, 3)
+        Dim os As String = Environment.OSVersion.Version.ToString.Substring(0, 3)
 
         Select Case os
             Case "6.2", "6.1"
@@ -607,16 +605,13 @@ Public Class Form1
                 Exit Sub
             End If
 
-            Dim tmp_tn As New TreeNode
             Dim dd As Integer = 0
-
-            tmp_tn = TreeView1.SelectedNode
 
             Dim xmlr As System.Xml.XmlReader = System.Xml.XmlReader.Create("bookmark.xml")
 
             While xmlr.Read = True
                 If (xmlr.NodeType = System.Xml.XmlNodeType.Element And xmlr.LocalName = "title") Then
-                    If tmp_tn.Text = xmlr.ReadString Then
+                    If TreeView1.SelectedNode.Text = xmlr.ReadString Then
                         dd = 1
                     End If
                 End If
@@ -669,7 +664,6 @@ Public Class Form1
             Button6.Text = "Make Directory"
             Button6.Left = 204
             Button6.Top = y
-            TreeView1.Height = TreeView1.Height
 
             TreeView1.ExpandAll()
 
